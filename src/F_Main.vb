@@ -142,7 +142,7 @@ Public Class F_Main
 
     ''' <summary>
     ''' Sends "{" every half second, up to 15 times, while the device is reset. Success needs "{"
-    ''' (0x7B) followed by 0x15. ReadExisting drops leftover bytes so they are not read as the next
+    ''' (0x7B) followed by 0x15. DiscardInBuffer drops leftover bytes so they are not read as the next
     ''' reply.
     ''' </summary>
     Function InitTransmission() As Boolean
@@ -157,7 +157,7 @@ Public Class F_Main
             If (SerialPort1.BytesToRead <> 0) Then
                 If SerialPort1.ReadByte = &H7B Then
                     eingabe = SerialPort1.ReadByte
-                    SerialPort1.ReadExisting()
+                    SerialPort1.DiscardInBuffer()
                     If eingabe = &H15 Then
                         InitTransmission = True
                         Exit For
@@ -378,7 +378,7 @@ Public Class F_Main
                 If SerialPort1.BytesToRead <> 0 Then
                     Dim eingabe As Integer
                     eingabe = SerialPort1.ReadByte
-                    SerialPort1.ReadExisting()
+                    SerialPort1.DiscardInBuffer()
                     If eingabe = &H6 Then
                         result = True
                         Exit For
@@ -415,7 +415,7 @@ Public Class F_Main
                 M_Pause.Pause(0.1)
                 If SerialPort1.BytesToRead <> 0 Then
                     eingabe = SerialPort1.ReadByte
-                    SerialPort1.ReadExisting()
+                    SerialPort1.DiscardInBuffer()
                     If eingabe = &H6 Then
                         result = True
                         Exit For
