@@ -171,7 +171,7 @@ Public Class F_Main
     ''' <summary>
     ''' Sends each 132-byte block with Send_Data. Block numbers run 1..255, then wrap to 0 and
     ''' Bigblock goes up, so the number always fits one byte. On a failed block the controls are
-    ''' restored here and False is returned.
+    ''' restored here and False is returned; an unanswered end of transmission returns False too.
     ''' </summary>
     Function Flash(ByVal Datei As String) As Boolean
         L_Status.Text = "Flashing..."
@@ -216,8 +216,8 @@ Public Class F_Main
                             Bigblock = Bigblock + 1
                         Else
                             Blocknumber = Blocknumber + 1
-                            If P_Progress.Value + 1 <= P_Progress.Maximum Then P_Progress.Value = P_Progress.Value + 1
                         End If
+                        If P_Progress.Value + 1 <= P_Progress.Maximum Then P_Progress.Value = P_Progress.Value + 1
                     End If
                     Bytecount = 3
                 End If
@@ -226,7 +226,7 @@ Public Class F_Main
         Reader.Close()
         Reader.Dispose()
         Reader = Nothing
-        FinalTransmission()
+        If FinalTransmission() = False Then Return False
         T_Status.Text = T_Status.Text & vbNewLine & "Ready, thanks have a nice day."
         Return True
     End Function
@@ -400,12 +400,14 @@ Public Class F_Main
     ''' <summary>
     ''' Sends 0x04 with the same 6 tries and 1 s reply window as Send_Data. Retry is the counter
     ''' shared with Send_Data and is reset here.
+    ''' Gives False when the board never answers 0x06.
     ''' </summary>
-    Private Function FinalTransmission()
+    Private Function FinalTransmission() As Boolean
         Dim result As Boolean
         Dim eingabe As Integer
         Dim x As Integer
         Retry = 0
+        FinalTransmission = True
         Do
             T_Status.Text = T_Status.Text & vbNewLine & "Finalize Transmission"
 
@@ -431,6 +433,7 @@ Public Class F_Main
         Loop While Retry <= 5
         Beep()
         T_Status.Text = T_Status.Text & vbNewLine & "ABORT To many retry's"
+        FinalTransmission = False
         Exit Function
     End Function
     Private Sub T_Status_TextChanged(sender As System.Object, e As System.EventArgs) Handles T_Status.TextChanged

@@ -8,6 +8,9 @@ Public Class SerialTests
     ' Links COMn to one end of a new pseudo-terminal pair and gives the path of the other end.
     Private Function Line(n As Integer) As String
         Dim other As String = Path.GetFullPath("line" & n)
+        ' Links left by an earlier run would pass the wait below before socat has made its own.
+        File.Delete(other)
+        File.Delete("COM" & n)
         Started.Add(Process.Start("socat", "pty,raw,echo=0,link=COM" & n & " pty,raw,echo=0,link=" & other))
         Dim waited As Integer = 0
         Do Until File.Exists(other) AndAlso File.Exists("COM" & n)
@@ -24,6 +27,32 @@ Public Class SerialTests
         Started.Add(Process.Start("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Board.exe") & " " & Line(n) & " " & prefix))
         Return prefix
     End Function
+
+    ' A board on the far end of COMn that takes the handshake and every block but never answers
+    ' the end of transmission (0x04).
+    Private Sub Mute(n As Integer)
+        Dim other As String = Line(n)
+        Dim input As New FileStream(other, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+        Dim output As New FileStream(other, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
+        Dim board As New Threading.Thread(
+            Sub()
+                Do
+                    Select Case input.ReadByte()
+                        Case &H7B
+                            output.Write({&H7B, &H15}, 0, 2)
+                        Case &H1
+                            For i As Integer = 1 To 131
+                                input.ReadByte()
+                            Next
+                            output.WriteByte(&H6)
+                        Case &H4
+                            Exit Do
+                    End Select
+                    output.Flush()
+                Loop
+            End Sub) With {.IsBackground = True}
+        board.Start()
+    End Sub
 
     Private Shared Function Opened(n As Integer) As F_Main
         Dim form As F_Main = FormTests.Started()
@@ -76,6 +105,20 @@ Public Class SerialTests
         form.C_Start.PerformClick()
 
         Assert.EndsWith("ABORT To many retry's", form.T_Status.Text)
+        Assert.Equal("Connected", form.L_Status.Text)
+        Assert.True(form.C_Start.Enabled And form.C_Open.Enabled And form.C_Datei.Enabled And form.C_EEPROM.Enabled)
+    End Sub
+
+    <Fact>
+    Sub StartFailsWhenTheBoardNeverAnswersTheEnd()
+        Mute(14)
+        Dim form As F_Main = Opened(14)
+        form.C_EEPROM.Checked = False
+        form.T_Hexfile.Text = HexFile.Write(HexFile.Sample(16))
+        form.C_Start.PerformClick()
+
+        Assert.EndsWith("ABORT To many retry's" & vbNewLine & "Flash failed!", form.T_Status.Text)
+        Assert.DoesNotContain("Ready", form.T_Status.Text)
         Assert.Equal("Connected", form.L_Status.Text)
         Assert.True(form.C_Start.Enabled And form.C_Open.Enabled And form.C_Datei.Enabled And form.C_EEPROM.Enabled)
     End Sub
