@@ -99,7 +99,7 @@ Public Class F_Main
         Dim x, y As Integer
         Dim z As Integer
         Dim Reader As StreamReader
-        Dim BlockCount As String
+        Dim BlockCount As Integer
         BlockCount = 0
         ' Versuch die angegebene Datei zu öffnen.
         Bytecount = 3
@@ -137,7 +137,7 @@ Public Class F_Main
             End If
         Loop
         Reader.Close()
-        GetBlocks = CInt(BlockCount)
+        GetBlocks = BlockCount
     End Function
 
     ''' <summary>

@@ -15,7 +15,7 @@ Module Globals
         For i = Len(strHex) To 1 Step -1
             dec = dec + (InStr(1, "0123456789ABCDEF", Mid(strHex, i, 1)) - 1) * 16 ^ (Len(strHex) - i)
         Next
-        Hex2Dec = CStr(dec)
+        Hex2Dec = dec
     End Function
 
     Function IntelBytecount(ByVal strHex As String) As Byte
