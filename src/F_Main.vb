@@ -96,7 +96,7 @@ Public Class F_Main
     ''' </summary>
     Function GetBlocks(ByVal Dateiname As String) As Integer
         Dim t As String
-        Dim x, y As Integer
+        Dim y As Integer
         Dim z As Integer
         Dim Reader As StreamReader
         Dim BlockCount As Integer
@@ -176,7 +176,7 @@ Public Class F_Main
     Function Flash(ByVal Datei As String) As Boolean
         L_Status.Text = "Flashing..."
         Dim t As String
-        Dim x, y, z As Integer
+        Dim y, z As Integer
         Dim Reader As StreamReader
         Reader = New StreamReader(Datei)
         Bigblock = 1
