@@ -6,7 +6,7 @@ Public Class F_Main
         End
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub F_Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         L_Info.Text = "JalmeNo v." & Version
         L_Status.Text = "Disconnected"
         C_Comport.Items.Clear()
